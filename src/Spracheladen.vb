@@ -71,15 +71,13 @@ Module SpracheLaden
                     End Try
                 Case "ENGLISH"
                     Dim InfEn As System.IO.FileInfo
-                    InfEn = New System.IO.FileInfo(Verz & "\TSE_SYSTEM_ENGLISH.DAT")
+                    InfEn = New System.IO.FileInfo(Verz & "\TSE_SYSTEM_English.DAT")
 
 
                     Try
                         'Pruefen ob Datei vorhanden
                         If InfEn.Exists Then
 
-                            ' Windows file names ignore case, so this opens the same file checked
-                            ' as ENGLISH above.
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_English.DAT", System.Text.Encoding.Default, False)
                         Else
                             MsgBox("File:TSE_SYSTEM_English.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
