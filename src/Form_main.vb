@@ -6,4 +6,8 @@ Public Class Form_main
         ToolStripLabel1.Text = OBJ_TxT(1)
     End Sub
 
+    Private Sub Form_main_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        Adapter_suchen()
+    End Sub
+
 End Class

@@ -317,10 +317,38 @@ Module Serial_Protokoll
             ' escaped checksum.
             B_TxD_LAE = Zae
         End Sub
+        ''' <summary>
+        ''' Reads one reply from Strm into the receive buffer: STX, length byte L, then the bytes up
+        ''' to the checksum at L + 2, dropping the 00 that follows each STX after index 1. True when
+        ''' the checksum matches; False when it does not or the reply does not come in full.
+        ''' </summary>
+        Public Function RxD_Empfangen(ByVal Strm As System.IO.Stream) As Boolean
+            Dim i As Integer
+            Try
+                B_RxD_Buffer(0) = Strm.ReadByte()
+                B_RxD_Buffer(1) = Strm.ReadByte()
+                For i = 2 To B_RxD_Buffer(1) + 2
+                    B_RxD_Buffer(i) = Strm.ReadByte()
+                    If B_RxD_Buffer(i) = STX Then Strm.ReadByte()
+                Next
+                Return B_RxD_Buffer(0) = STX And RxD_CRC(B_RxD_Buffer(1) + 1) = B_RxD_Buffer(B_RxD_Buffer(1) + 2)
+            Catch ex As Exception
+                Return False
+            End Try
+        End Function
     End Class
     Public Class Auswertung_Empfang
         Public Sub New()
 
+        End Sub
+        ''' <summary>
+        ''' Hands a received frame on by its control byte.
+        ''' </summary>
+        Public Sub Empfang_auswerten()
+            Select Case SerData.Empf_Steuerbyte
+                Case STB.Dongle_pruefen
+                    Dongle_Pruefen_0x68()
+            End Select
         End Sub
         ''' <summary>
         ''' Accepts the adapter only if three checks pass. The reply length byte must be 30, the
