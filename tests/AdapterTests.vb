@@ -55,15 +55,4 @@ Public Class AdapterTests
         Next
     End Sub
 
-    ''' <summary>
-    ''' A reply counts only when it comes in full and its checksum at L + 2 matches.
-    ''' </summary>
-    <Theory>
-    <InlineData(New Byte() {2, 1, &H68, &H72}, True)>
-    <InlineData(New Byte() {2, 1, &H68, &H73}, False)>
-    <InlineData(New Byte() {2, 30, &H68}, False)>
-    Public Sub Reply_is_taken_only_whole_and_with_its_checksum(ByVal Antwort() As Byte, ByVal Gueltig As Boolean)
-        Assert.Equal(Gueltig, SerData.RxD_Empfangen(New IO.MemoryStream(Antwort)))
-    End Sub
-
 End Class

@@ -30,4 +30,15 @@ Public Class ProtokollTests
         Assert.Equal(New Byte() {2, 13, 4, &H11, &H22, &H33, &H44, &H55, &H66, &H77, &H88, 0, 0, 0, &HEC}, Gesendet())
     End Sub
 
+    ''' <summary>
+    ''' A reply counts only when it comes in full and its checksum at L + 2 matches.
+    ''' </summary>
+    <Theory>
+    <InlineData(New Byte() {2, 1, &H68, &H72}, True)>
+    <InlineData(New Byte() {2, 1, &H68, &H73}, False)>
+    <InlineData(New Byte() {2, 30, &H68}, False)>
+    Public Sub Reply_is_taken_only_whole_and_with_its_checksum(ByVal Antwort() As Byte, ByVal Gueltig As Boolean)
+        Assert.Equal(Gueltig, SerData.RxD_Empfangen(New IO.MemoryStream(Antwort)))
+    End Sub
+
 End Class
