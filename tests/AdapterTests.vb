@@ -14,6 +14,8 @@ Public Class AdapterTests
     ''' search on a new main window.
     ''' </summary>
     Private Sub Suchen_mit_Adapter(ByVal Sn As String, ByVal Version As String)
+        ' A link left by an earlier stand-in would be taken before socat makes the new one.
+        IO.File.Delete("/dev/ttyUSB0")
         Dim Stub As Process = Process.Start("socat", "pty,raw,echo=0,link=/dev/ttyUSB0 EXEC:""mono " &
             IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Adapter.exe") & " " & Sn & " " & Version & """")
         Try
