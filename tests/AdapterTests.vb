@@ -26,9 +26,9 @@ Public Class AdapterTests
             Freigabe = False
             Adapter_suchen()
         Finally
-            Fenster.SerialPort1.Close()
             Stub.Kill()
             Stub.WaitForExit()
+            Fenster.SerialPort1.Close()
         End Try
     End Sub
 
