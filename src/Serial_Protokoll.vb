@@ -370,6 +370,8 @@ Module Serial_Protokoll
                 Stelle = Byt0.ToString("x")
                 If Len(Trim(Stelle)) = 1 Then
                     STR = "0" + Stelle
+                Else
+                    STR = Stelle
                 End If
 
                 Byt1 = SerData.RxD_Buffer(4)

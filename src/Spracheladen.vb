@@ -62,6 +62,7 @@ Module SpracheLaden
                         'Pruefen ob Datei vorhanden
                         If InfOe.Exists Then
 
+                            textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_Deutsch.DAT", System.Text.Encoding.Default, False)
                         Else
                             MsgBox("File:TSE_SYSTEM_Deutsch.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
@@ -78,6 +79,7 @@ Module SpracheLaden
                         'Pruefen ob Datei vorhanden
                         If InfEn.Exists Then
 
+                            textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_English.DAT", System.Text.Encoding.Default, False)
                         Else
                             MsgBox("File:TSE_SYSTEM_English.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
@@ -93,6 +95,7 @@ Module SpracheLaden
                         'Pruefen ob Datei vorhanden
                         If InfFr.Exists Then
 
+                            textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_Francais.DAT", System.Text.Encoding.Default, False)
                         Else
                             MsgBox("File:TSE_SYSTEM_Francais.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
@@ -109,6 +112,7 @@ Module SpracheLaden
                         'Pruefen ob Datei vorhanden
                         If InfNe.Exists Then
 
+                            textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_Nederlands.DAT", System.Text.Encoding.Default, False)
                         Else
                             MsgBox("File:TSE_SYSTEM_Nederlands.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
@@ -125,6 +129,7 @@ Module SpracheLaden
                         'Pruefen ob Datei vorhanden
                         If Info.Exists Then
 
+                            textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_Deutsch.DAT", System.Text.Encoding.Default, False)
                         Else
                             MsgBox("File:TSE_SYSTEM_Deutsch.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
@@ -144,6 +149,7 @@ Module SpracheLaden
                     Lauf = Lauf + 1
                 End If
             End While
+            textfile.Close()
 
         End Sub
         'Properties 
