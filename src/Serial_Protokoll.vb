@@ -124,7 +124,7 @@ Module Serial_Protokoll
         ''' The escaped frame that is actually sent. Only the first B_TxD_LAE bytes are valid.
         ''' </summary>
         Public B_TxD_Data(TxD_Buff_Lae) As Byte 'Enthaelt die zu sendenen Daten CRC, Adresse, STX, Paketlaenge, Steuerbyte, 
-        Private B_RxD_Buffer(TxD_Buff_Lae) As Byte 'Enhaelt die Empfangenen Daten der Platine
+        Private B_RxD_Buffer(RxD_Buff_Lae) As Byte 'Enhaelt die Empfangenen Daten der Platine
         ''' <summary>
         ''' Has five slots, but only the first Adr_Laenge (4) are copied into the packet.
         ''' </summary>
@@ -185,12 +185,9 @@ Module Serial_Protokoll
             End Set
         End Property
 
-        ''' <summary>
-        ''' Position matches Prtkl.Pos_SteuB.
-        ''' </summary>
         Public ReadOnly Property Empf_Steuerbyte() As Byte
             Get
-                Return B_RxD_Buffer(2)
+                Return B_RxD_Buffer(Prtkl.Pos_SteuB)
             End Get
         End Property
 
@@ -203,12 +200,9 @@ Module Serial_Protokoll
             End Set
         End Property
 
-        ''' <summary>
-        ''' Position matches Prtkl.Pos_Laenge.
-        ''' </summary>
         Public ReadOnly Property Empf_PaketLaenge() As Byte
             Get
-                Return B_RxD_Buffer(1)
+                Return B_RxD_Buffer(Prtkl.Pos_Laenge)
             End Get
         End Property
 
@@ -260,11 +254,11 @@ Module Serial_Protokoll
             ' Clears 119 entries, indices 0 to 118 of B_TxD_Data.
             Array.Clear(B_TxD_Data, 0, 119) ' So werden alle Daten =0 
             'Kopieren des Telegramms in B_TxD_Data(Buffer)
-            B_TxD_Buffer(0) = STX
+            B_TxD_Buffer(Prtkl.Pos_STX) = STX
             ' B_LAE is the index of the last byte covered by the checksum. The checksum goes right
             ' after it at B_LAE + 1, which must stay at or below 120.
-            B_TxD_Buffer(1) = B_LAE
-            B_TxD_Buffer(2) = B_STB
+            B_TxD_Buffer(Prtkl.Pos_Laenge) = B_LAE
+            B_TxD_Buffer(Prtkl.Pos_SteuB) = B_STB
 
 
             Dim Zae As Integer
@@ -325,13 +319,13 @@ Module Serial_Protokoll
         Public Function RxD_Empfangen(ByVal Strm As System.IO.Stream) As Boolean
             Dim i As Integer
             Try
-                B_RxD_Buffer(0) = Strm.ReadByte()
-                B_RxD_Buffer(1) = Strm.ReadByte()
-                For i = 2 To B_RxD_Buffer(1) + 2
+                B_RxD_Buffer(Prtkl.Pos_STX) = Strm.ReadByte()
+                B_RxD_Buffer(Prtkl.Pos_Laenge) = Strm.ReadByte()
+                For i = Prtkl.Pos_SteuB To Empf_PaketLaenge + 2
                     B_RxD_Buffer(i) = Strm.ReadByte()
                     If B_RxD_Buffer(i) = STX Then Strm.ReadByte()
                 Next
-                Return B_RxD_Buffer(0) = STX And RxD_CRC(B_RxD_Buffer(1) + 1) = B_RxD_Buffer(B_RxD_Buffer(1) + 2)
+                Return B_RxD_Buffer(Prtkl.Pos_STX) = STX And RxD_CRC(Empf_PaketLaenge + 1) = B_RxD_Buffer(Empf_PaketLaenge + 2)
             Catch ex As Exception
                 Return False
             End Try
@@ -364,7 +358,7 @@ Module Serial_Protokoll
             Dim Stelle As String
             Dim STR As String
             STR = ""
-            If SerData.RxD_Buffer(1) = 30 Then
+            If SerData.RxD_Buffer(Prtkl.Pos_Laenge) = 30 Then
 
                 Byt0 = SerData.RxD_Buffer(3)
                 Stelle = Byt0.ToString("x")

@@ -40,7 +40,7 @@ Module Start
                 Continue For
             End Try
             SerData.SteuerByte = STB.Dongle_pruefen
-            SerData.Paketlaenge = 2
+            SerData.Paketlaenge = Prtkl.Pos_SteuB
             SerData.TxD_Vorbereiten("STANDARD")
             Form_main.SerialPort1.Write(SerData.B_TxD_Data, 0, SerData.B_TxD_LAE)
             If SerData.RxD_Empfangen(Form_main.SerialPort1.BaseStream) Then
