@@ -65,7 +65,7 @@ Module SpracheLaden
                             textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_Deutsch.DAT", System.Text.Encoding.Default, False)
                         Else
-                            MsgBox("File:TSE_SYSTEM_Deutsch.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
+                            MsgBox("File:TSE_SYSTEM_Deutsch.DAT" & vbCr & "NOT FOUND ERROR Nr.: 000002", MsgBoxStyle.Information)
                         End If
                     Catch ex As Exception
                         MessageBox.Show("ERROR : " & ex.Message)
@@ -82,7 +82,7 @@ Module SpracheLaden
                             textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_English.DAT", System.Text.Encoding.Default, False)
                         Else
-                            MsgBox("File:TSE_SYSTEM_English.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
+                            MsgBox("File:TSE_SYSTEM_English.DAT" & vbCr & "NOT FOUND ERROR Nr.: 000002", MsgBoxStyle.Information)
                         End If
                     Catch ex As Exception
                         MessageBox.Show("ERROR : " & ex.Message)
@@ -98,7 +98,7 @@ Module SpracheLaden
                             textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_Francais.DAT", System.Text.Encoding.Default, False)
                         Else
-                            MsgBox("File:TSE_SYSTEM_Francais.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
+                            MsgBox("File:TSE_SYSTEM_Francais.DAT" & vbCr & "NOT FOUND ERROR Nr.: 000002", MsgBoxStyle.Information)
                         End If
                     Catch ex As Exception
                         MessageBox.Show("ERROR : " & ex.Message)
@@ -115,7 +115,7 @@ Module SpracheLaden
                             textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_Nederlands.DAT", System.Text.Encoding.Default, False)
                         Else
-                            MsgBox("File:TSE_SYSTEM_Nederlands.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
+                            MsgBox("File:TSE_SYSTEM_Nederlands.DAT" & vbCr & "NOT FOUND ERROR Nr.: 000002", MsgBoxStyle.Information)
                         End If
                     Catch ex As Exception
                         MessageBox.Show("ERROR : " & ex.Message)
@@ -132,7 +132,7 @@ Module SpracheLaden
                             textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_Deutsch.DAT", System.Text.Encoding.Default, False)
                         Else
-                            MsgBox("File:TSE_SYSTEM_Deutsch.DAT" & Chr(13) & "NOT FOUND ERROR Nr.: 000002", 64)
+                            MsgBox("File:TSE_SYSTEM_Deutsch.DAT" & vbCr & "NOT FOUND ERROR Nr.: 000002", MsgBoxStyle.Information)
                         End If
                     Catch ex As Exception
                         MessageBox.Show("ERROR : " & ex.Message)
