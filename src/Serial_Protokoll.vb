@@ -217,32 +217,30 @@ Module Serial_Protokoll
         ''' </summary>
         Private Function TxD_CRC(ByVal PaketLaenge As Byte) As Byte
             Dim Hcrc As Integer
-            Dim Lauf, Anz As Byte
+            Dim Lauf As Byte
             Hcrc = 0
-            Anz = PaketLaenge
-            For Lauf = 0 To Anz
+            For Lauf = 0 To PaketLaenge
                 Hcrc = Hcrc * 2
                 If Hcrc > 255 Then Hcrc = Hcrc - 255
                 Hcrc = Hcrc + B_TxD_Buffer(Lauf)
                 If Hcrc > 255 Then Hcrc = Hcrc - 255
             Next
-            Return (CByte(Hcrc))
+            Return CByte(Hcrc)
         End Function
         ''' <summary>
         ''' Same doubling and fold as TxD_CRC, but over the received buffer.
         ''' </summary>
         Public Function RxD_CRC(ByVal PaketLaenge As Byte) As Byte
             Dim Hcrc As Integer
-            Dim Lauf, Anz As Byte
+            Dim Lauf As Byte
             Hcrc = 0
-            Anz = PaketLaenge
-            For Lauf = 0 To Anz
+            For Lauf = 0 To PaketLaenge
                 Hcrc = Hcrc * 2
                 If Hcrc > 255 Then Hcrc = Hcrc - 255
                 Hcrc = Hcrc + B_RxD_Buffer(Lauf)
                 If Hcrc > 255 Then Hcrc = Hcrc - 255
             Next
-            Return (CByte(Hcrc))
+            Return CByte(Hcrc)
         End Function
         ''' <summary>
         ''' Builds the send frame in order: header, optional address block, checksum, then STX
@@ -262,7 +260,6 @@ Module Serial_Protokoll
 
 
             Dim Zae As Integer
-            Dim Crc_Pos As Integer
             Dim i As Integer
             Select Case Variante
                 Case "BW_PROTOKOLL"
@@ -273,16 +270,13 @@ Module Serial_Protokoll
                     B_TxD_Buffer(Prtkl.Pos_Res_0) = 0
                     B_TxD_Buffer(Prtkl.Pos_Res_1) = 0
                     B_TxD_Buffer(Prtkl.Pos_Res_2) = 0
-                    'CRC Position
-                    Crc_Pos = CByte(B_LAE + 1)
                     'Berechnung und eintragen des CRC in den Sendebuffer  
-                    B_TxD_Buffer(Crc_Pos) = TxD_CRC(B_LAE)
+                    B_TxD_Buffer(B_LAE + 1) = TxD_CRC(B_LAE)
                 ' Bytes 3 to B_LAE are used exactly as the caller already wrote them through the
                 ' default property.
                 Case "STANDARD"
-                    Crc_Pos = CByte(B_LAE + 1)
                     'Berechnung und eintragen des CRC in den Sendebuffer  
-                    B_TxD_Buffer(Crc_Pos) = TxD_CRC(B_LAE)
+                    B_TxD_Buffer(B_LAE + 1) = TxD_CRC(B_LAE)
             End Select
 
             Zae = 0
@@ -290,18 +284,18 @@ Module Serial_Protokoll
 
             ' Runs to B_LAE + 1 so the checksum byte is escaped too. Positions 0 and 1 are never
             ' escaped, which keeps the leading STX single.
-            For i = 0 To CByte(B_LAE + 1)
+            For i = 0 To B_LAE + 1
                 'Einfuegen des DLE in den Datenstrom, wenn autch nur ein Byte dem 
                 'STX gleicht, dann muss ein DLE eingefuegt werden
                 If (i > 1) And (B_TxD_Buffer(i) = STX) Then
                     'Datenstrom DLE+STX 
                     B_TxD_Data(Zae) = B_TxD_Buffer(i)
                     Zae = Zae + 1
-                    ' Nothing assigned to a Byte is 0, so an STX inside the data goes out as STX
+                    ' An STX inside the data goes out as STX
                     ' followed by 0x00. Example: 02 03 02 07 27 becomes 02 03 02 00 07 27, six
                     ' bytes. Each such byte adds one to the frame, which must still fit into 121
                     ' slots.
-                    B_TxD_Data(Zae) = Nothing
+                    B_TxD_Data(Zae) = 0
                 Else
                     B_TxD_Data(Zae) = B_TxD_Buffer(i)
                 End If
@@ -351,9 +345,7 @@ Module Serial_Protokoll
         ''' D_Check.Adapter_pruefen runs afterwards on every path.
         ''' </summary>
         Private Sub Dongle_Pruefen_0x68()
-            Dim FuZ(14) As String
             Dim CheckSN As Double
-            Dim SN(6) As String
             Dim Byt0, Byt1, Byt2, Byt3 As Byte
             Dim Stelle As String
             Dim STR As String
