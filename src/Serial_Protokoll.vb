@@ -348,16 +348,16 @@ Module Serial_Protokoll
             Dim CheckSN As Double
             Dim Byt0, Byt1, Byt2, Byt3 As Byte
             Dim Stelle As String
-            Dim STR As String
-            STR = ""
+            Dim SnText As String
+            SnText = ""
             If SerData.RxD_Buffer(Prtkl.Pos_Laenge) = 30 Then
 
                 Byt0 = SerData.RxD_Buffer(3)
                 Stelle = Byt0.ToString("x")
                 If Len(Trim(Stelle)) = 1 Then
-                    STR = "0" + Stelle
+                    SnText = "0" + Stelle
                 Else
-                    STR = Stelle
+                    SnText = Stelle
                 End If
 
                 Byt1 = SerData.RxD_Buffer(4)
@@ -366,10 +366,10 @@ Module Serial_Protokoll
                 Stelle = Byt1.ToString("x")
                 If Len(Trim(Stelle)) = 1 Then
                     Stelle = "0" + Stelle
-                    STR = STR + Stelle
+                    SnText = SnText + Stelle
 
                 Else
-                    STR = STR + Stelle
+                    SnText = SnText + Stelle
                 End If
 
 
@@ -377,22 +377,22 @@ Module Serial_Protokoll
                 Stelle = Byt2.ToString("x")
                 If Len(Trim(Stelle)) = 1 Then
                     Stelle = "0" + Stelle
-                    STR = STR + Stelle
+                    SnText = SnText + Stelle
                 Else
-                    STR = STR + Stelle
+                    SnText = SnText + Stelle
                 End If
 
                 Byt3 = SerData.RxD_Buffer(6)
                 Stelle = Byt3.ToString("x")
                 If Len(Trim(Stelle)) = 1 Then
                     Stelle = "0" + Stelle
-                    STR = STR + Stelle
+                    SnText = SnText + Stelle
                 Else
-                    STR = STR + Stelle
+                    SnText = SnText + Stelle
                 End If
 
 
-                USB(USBcnt - 1).Sn = STR
+                USB(USBcnt - 1).Sn = SnText
                 USB(USBcnt - 1).Sn0 = Byt0
                 USB(USBcnt - 1).Sn1 = Byt1
                 USB(USBcnt - 1).Sn2 = Byt2
@@ -400,7 +400,7 @@ Module Serial_Protokoll
 
 
                 ' Val reads the lowercase hex string as a number, e.g. "0a0b0c0d" gives 168496141.
-                CheckSN = Val("&H" + STR)
+                CheckSN = Val("&H" + SnText)
                 USB(USBcnt - 1).Hd = CheckSN
                 ' Both bounds are exclusive.
                 If CheckSN < 67108865 And CheckSN > 62914560 Then
