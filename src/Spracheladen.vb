@@ -55,12 +55,12 @@ Module SpracheLaden
             Select Case Datei_Verzeichniss.OBJ_Init.InitSprache '"DEUTSCH", "ENGLISH", "FRANCAIS", "NEDERLANDS"
                 Case "DEUTSCH"
 
-                    Dim InfOe As System.IO.FileInfo
-                    InfOe = New System.IO.FileInfo(Verz & "\TSE_SYSTEM_Deutsch.DAT")
+                    Dim InfDe As System.IO.FileInfo
+                    InfDe = New System.IO.FileInfo(Verz & "\TSE_SYSTEM_Deutsch.DAT")
 
                     Try
                         'Pruefen ob Datei vorhanden
-                        If InfOe.Exists Then
+                        If InfDe.Exists Then
 
                             textfile.Close()
                             textfile = New System.IO.StreamReader(Verz & "\TSE_SYSTEM_Deutsch.DAT", System.Text.Encoding.Default, False)
