@@ -5,7 +5,7 @@ Module D_Check
     ''' its serial number; otherwise SerialPort1 closes and the search goes on.
     ''' </summary>
     Public Sub Adapter_pruefen(ByVal Nr As Integer)
-        If USB(Nr).Ch Then
+        If USB(Nr).Akzeptiert Then
             Form_main.ToolStripLabel1.Text = USB(Nr).Sn
         Else
             Form_main.SerialPort1.Close()

@@ -401,18 +401,18 @@ Module Serial_Protokoll
 
                 ' Val reads the lowercase hex string as a number, e.g. "0a0b0c0d" gives 168496141.
                 CheckSN = Val("&H" + SnText)
-                USB(USBcnt - 1).Hd = CheckSN
+                USB(USBcnt - 1).SnWert = CheckSN
                 ' Both bounds are exclusive.
                 If CheckSN < 67108865 And CheckSN > 62914560 Then
                     If SerData.RxD_Buffer(30) = 0 And SerData.RxD_Buffer(31) = 4 Then
-                        USB(USBcnt - 1).Ch = True
+                        USB(USBcnt - 1).Akzeptiert = True
                         OBJ_Init.ComNummer = Form_main.SerialPort1.PortName
                         Freigabe = True
                         Form_main.ToolStripLabel1.ForeColor = Color.Green
                         AdptVers = 4
                     ElseIf SerData.RxD_Buffer(30) = 0 And SerData.RxD_Buffer(31) = 5 Then
 
-                        USB(USBcnt - 1).Ch = True
+                        USB(USBcnt - 1).Akzeptiert = True
                         OBJ_Init.ComNummer = Form_main.SerialPort1.PortName
                         Freigabe = True
                         Form_main.ToolStripLabel1.ForeColor = Color.Green

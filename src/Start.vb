@@ -9,8 +9,8 @@ Module Start
     Public Structure Dongle_Daten
         Public Sn As String
         Public Sn0, Sn1, Sn2, Sn3 As Byte
-        Public Hd As Double
-        Public Ch As Boolean
+        Public SnWert As Double
+        Public Akzeptiert As Boolean
     End Structure
     Public USB(100) As Dongle_Daten
     Public USBcnt As Integer 'Anzahl der geprueften Ports

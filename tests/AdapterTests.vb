@@ -37,7 +37,7 @@ Public Class AdapterTests
         ' 03D00200 goes out as 03 D0 02 00 00: the 00 after the escaped STX is part of the number.
         Suchen_mit_Adapter("03D00200", "4")
         Assert.True(Freigabe)
-        Assert.True(USB(USB_Number).Ch)
+        Assert.True(USB(USB_Number).Akzeptiert)
         Assert.Equal("03d00200", USB(USB_Number).Sn)
         Assert.Equal("/dev/ttyUSB0", OBJ_Init.ComNummer)
         Assert.Equal("03d00200", Fenster.ToolStripLabel1.Text)
